@@ -15,7 +15,7 @@ namespace EVRITRO.LegoRcx.MusicSampleJS
 		/// Windows Forms requires the UI thread to run in a single-threaded apartment.
 		/// </summary>
 		[STAThread]
-		public static void main(String[] args)
+		public static void Main(String[] args)
 		{
 			Application.Run(new MusicForm());
 		}

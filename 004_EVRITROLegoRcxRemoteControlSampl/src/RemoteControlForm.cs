@@ -177,7 +177,7 @@ namespace EVRITRO.LegoRcx.RemoteControlSampleJS
         /// Windows Forms needs the UI thread in single-threaded apartment mode.
         /// </summary>
         [STAThread]
-        public static void main(String[] args)
+        public static void Main(String[] args)
         {
             System.Windows.Forms.Application.Run(
                 new RemoteControlForm());

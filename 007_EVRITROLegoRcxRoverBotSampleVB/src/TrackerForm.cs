@@ -79,6 +79,20 @@ public class TrackerForm : Form {
 
     #region "Methods"
 
+    public TrackerForm(Rcx rcx) {
+        InitializeComponent();
+
+        _rcx = rcx;
+        // The path is drawn onto an off-screen bitmap the size of the window, which DrawScreen
+        // copies to the window.
+        _trackedBitmap = new Bitmap(ClientSize.Width, ClientSize.Height);
+        _trackedGraphics = Graphics.FromImage(_trackedBitmap);
+        _screenGraphics = CreateGraphics();
+        _currentPoint = new Point(ClientSize.Width / 2, ClientSize.Height / 2);
+        // Degrees of heading per notch of power difference on each tick.
+        _speedPerNotch = 1.0;
+    }
+
     [DebuggerStepThrough()]
     private void InitializeComponent() {
         components = new System.ComponentModel.Container();
