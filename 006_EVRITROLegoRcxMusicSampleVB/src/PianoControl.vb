@@ -15,8 +15,8 @@ Public Class PianoControl
 		' 52 white keys share the width; at 664 pixels each is about 12.77. Paint divides the same
 		' way.
 		Dim WhiteWidth As Single = CType(Me.Width / 52, Single)
-		Dim WhiteIndex As Integer = CType(e.X / WhiteWidth, Integer)
-		Dim WhiteOctave As Integer = CType((WhiteIndex + 5) / 7, Integer)
+		Dim WhiteIndex As Integer = CType(Fix(e.X / WhiteWidth), Integer)
+		Dim WhiteOctave As Integer = (WhiteIndex + 5) \ 7
 		' Tone 0 is A, since 65 is the character code of 'A'.
 		Dim WhiteTone As Integer = WhiteIndex Mod 7
 		Dim PianoKey As String
@@ -24,7 +24,7 @@ Public Class PianoControl
 		' Only the top three quarters can hit a black key; lower clicks always give the white
 		' note.
 		If (e.Y) < (Me.Height * 3) / 4 And WhiteOctave < 8 Then
-			Dim OffsetInWhite As Integer = CType(e.X Mod WhiteWidth, Integer)
+			Dim OffsetInWhite As Integer = CType(Fix(e.X Mod WhiteWidth), Integer)
 			' The right third sits under the next black key; B and E have none and give the white
 			' note.
 			If OffsetInWhite > WhiteWidth * 2 / 3 Then
@@ -37,15 +37,8 @@ Public Class PianoControl
 							, WhiteOctave)
 				End Select
 			ElseIf OffsetInWhite < WhiteWidth * 1 / 3 And (WhiteOctave > 0 Or WhiteTone > 0) Then
-				' The left third sits under the previous black key, named as a flat; octave 0,
-				' tone 0 skips this.
-				WhiteTone = WhiteTone - 1
-				If WhiteTone < 0 Then
-					' From A this wraps to G of the octave below: tone 0, octave 4 becomes tone 6,
-					' octave 3.
-					WhiteTone = WhiteTone + 7
-					WhiteOctave = WhiteOctave - 1
-				End If
+				' The left third sits under the previous black key, named as this key's flat; C and
+				' F have none and give the white note. Octave 0, tone 0 skips this.
 				Select Case WhiteTone
 					Case 0, 1, 3, 4, 6
 						PianoKey = String.Format("{0}{1}Flat", System.Convert.ToChar(65 + WhiteTone) _
@@ -63,7 +56,7 @@ Public Class PianoControl
 				, WhiteOctave)
 		End If
 		' A name such as "C4Sharp" must match an enum member, or Enum.Parse throws.
-		Dim key As RcxNote = CType([Enum].Parse(System.Type.GetType("PianoKey"), PianoKey), RcxNote)
+		Dim key As RcxNote = CType([Enum].Parse(GetType(RcxNote), PianoKey), RcxNote)
 
     ' Raise 1 KeyPressed event'
     RaiseEvent PianoKeyPressed(Me, New PianoKeyPressedEventArgs(key))
