@@ -100,9 +100,11 @@ Partial Public Class RemoteControlForm
                     _rcx.MotorC.Power = _rcxPower
                 End If
             ElseIf _rightDown Then
-                If _rcx.MotorA.Power <> _rcxPower Or _rcx.MotorC.Power <> 0 Then ShowArrow(_upRightPictureBox)
-                _rcx.MotorA.Power = _rcxPower
-                _rcx.MotorC.Power = 0
+                If _rcx.MotorA.Power <> _rcxPower Or _rcx.MotorC.Power <> 0 Then
+                    ShowArrow(_upRightPictureBox)
+                    _rcx.MotorA.Power = _rcxPower
+                    _rcx.MotorC.Power = 0
+                End If
             Else
                 If _rcx.MotorA.Power <> _rcxPower Or _rcx.MotorC.Power <> _rcxPower Then
                     ShowArrow(_upPictureBox)
