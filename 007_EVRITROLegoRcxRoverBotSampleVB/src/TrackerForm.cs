@@ -245,9 +245,9 @@ public class TrackerForm : Form {
             _updateArrow = true;
         }
 
-        // Only motor C's power is halved here. For 8 and 8 this gives 8 + 4 = 12, and for 8 and -8
-        // it also gives 12, so turning in place still moves the point.
-        var distance = (int)Math.Round(Math.Round(Math.Abs(motorAPower) + Math.Abs(motorCPower) / 2.0, 0));
+        // The step is the mean of the two powers. For 8 and 8 this gives 8, and for 8 and -8 it
+        // also gives 8, so turning in place still moves the point.
+        var distance = (int)Math.Round(Math.Round((Math.Abs(motorAPower) + Math.Abs(motorCPower)) / 2.0, 0));
 
         // correct for negative values (backwards)
         if (motorAPower < 0 && motorCPower < 0)
@@ -256,10 +256,9 @@ public class TrackerForm : Form {
         if (distance != 0) {
             var newPoint = new Point(_currentPoint.X, _currentPoint.Y);
 
-            // The angle is divided by 2π before the trig call, so it is not a plain
-            // degree-to-radian conversion. For example, 90 becomes about 14.3.
-            var changeY = distance * Math.Sin(_angle / (2 * Math.PI));
-            var changeX = distance * Math.Cos(_angle / (2 * Math.PI));
+            // The angle is in degrees, so it is turned into radians for the trig calls.
+            var changeY = distance * Math.Sin(_angle * Math.PI / 180);
+            var changeX = distance * Math.Cos(_angle * Math.PI / 180);
 
             newPoint.Y += (int)Math.Round(Math.Round(changeY, 0));
             newPoint.X += (int)Math.Round(Math.Round(changeX, 0));
@@ -284,18 +283,18 @@ public class TrackerForm : Form {
     }
 
     /// <summary>
-    /// Draws two 8-pixel red lines from the current point, 45 units either side of the heading,
+    /// Draws two 8-pixel red lines from the current point, 45 degrees either side of the heading,
     /// using the same angle scaling as the movement step.
     /// </summary>
     private void DrawArrowVector() {
         var arrowSide1 = new Point(_currentPoint.X, _currentPoint.Y);
         var arrowSide2 = new Point(_currentPoint.X, _currentPoint.Y);
 
-        arrowSide1.X = arrowSide1.X + (int)Math.Round(-8 * Math.Cos((_angle + 45) / (2 * Math.PI)));
-        arrowSide1.Y = arrowSide1.Y + (int)Math.Round(-8 * Math.Sin((_angle + 45) / (2 * Math.PI)));
+        arrowSide1.X = arrowSide1.X + (int)Math.Round(-8 * Math.Cos((_angle + 45) * Math.PI / 180));
+        arrowSide1.Y = arrowSide1.Y + (int)Math.Round(-8 * Math.Sin((_angle + 45) * Math.PI / 180));
 
-        arrowSide2.X = arrowSide2.X + (int)Math.Round(-8 * Math.Cos((_angle - 45) / (2 * Math.PI)));
-        arrowSide2.Y = arrowSide2.Y + (int)Math.Round(-8 * Math.Sin((_angle - 45) / (2 * Math.PI)));
+        arrowSide2.X = arrowSide2.X + (int)Math.Round(-8 * Math.Cos((_angle - 45) * Math.PI / 180));
+        arrowSide2.Y = arrowSide2.Y + (int)Math.Round(-8 * Math.Sin((_angle - 45) * Math.PI / 180));
 
         _oldArrowSide1 = arrowSide1;
         _oldArrowSide2 = arrowSide2;
