@@ -48,6 +48,11 @@ public class TrackerForm : Form {
             _rcx.Dispose();
         }
         if (disposing) if (components != null) components.Dispose();
+        if (disposing) {
+            _screenGraphics.Dispose();
+            _trackedGraphics.Dispose();
+            _trackedBitmap.Dispose();
+        }
         base.Dispose(disposing);
     }
     
