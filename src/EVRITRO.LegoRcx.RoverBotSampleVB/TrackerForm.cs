@@ -43,8 +43,7 @@ public class TrackerForm : Form {
     /// The Rcx passed in is disposed here, so the form owns it once constructed.
     /// </summary>
     protected override void Dispose(bool disposing) {
-        if (_rcx == null) {
-        } else {
+        if (_rcx != null) {
             _rcx.Dispose();
         }
         if (disposing) if (components != null) components.Dispose();
@@ -143,7 +142,7 @@ public class TrackerForm : Form {
             // Shifting by 16 maps the difference to cases 0 to 32. Each pair of adjacent
             // differences shares one step, so a difference of 16 gives 8 notches. Any difference
             // outside that range throws.
-            switch (power - -16) {
+            switch (power + 16) {
                 case 0:
                     angleChange = -8 * _speedPerNotch;
                     break;
@@ -252,7 +251,7 @@ public class TrackerForm : Form {
 
         // The step is the mean of the two powers. For 8 and 8 this gives 8, and for 8 and -8 it
         // also gives 8, so turning in place still moves the point.
-        var distance = (int)Math.Round(Math.Round((Math.Abs(motorAPower) + Math.Abs(motorCPower)) / 2.0, 0));
+        var distance = (int)Math.Round((Math.Abs(motorAPower) + Math.Abs(motorCPower)) / 2.0, 0);
 
         // correct for negative values (backwards)
         if (motorAPower < 0 && motorCPower < 0)
@@ -265,8 +264,8 @@ public class TrackerForm : Form {
             var changeY = distance * Math.Sin(_angle * Math.PI / 180);
             var changeX = distance * Math.Cos(_angle * Math.PI / 180);
 
-            newPoint.Y += (int)Math.Round(Math.Round(changeY, 0));
-            newPoint.X += (int)Math.Round(Math.Round(changeX, 0));
+            newPoint.Y += (int)Math.Round(changeY, 0);
+            newPoint.X += (int)Math.Round(changeX, 0);
 
             // The path is drawn onto the off-screen bitmap so it persists. The arrow goes straight
             // to the screen and is redrawn on each paint.
