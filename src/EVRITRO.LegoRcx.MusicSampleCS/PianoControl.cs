@@ -86,7 +86,7 @@ namespace EVRITRO.LegoRcx.MusicSampleCS
 		/// every built name must exist in that enum or Enum.Parse throws.
 		/// </summary>
 		private void PianoControl_MouseDown(object sender, System.Windows.Forms.MouseEventArgs e) {
-			double whiteKeyWidth = (double)(this.Width) / 52.0;
+			double whiteKeyWidth = this.Width / 52.0;
 			// With 52 white keys across the width; on an 832 pixel control each key is 16 pixels,
 			// so X = 40 gives key 2.
 			int keyOffset = (int)(e.X / whiteKeyWidth);
@@ -110,10 +110,10 @@ namespace EVRITRO.LegoRcx.MusicSampleCS
 						case 3: // D
 						case 5: // F
 						case 6: // G
-							keyName = System.Convert.ToChar(((int)'A') + whiteKeyOffset).ToString() + octaveOffset.ToString() + "Sharp";
+							keyName = System.Convert.ToChar('A' + whiteKeyOffset).ToString() + octaveOffset.ToString() + "Sharp";
 							break;
 						default: // No black key above this one (see switch, above)
-							keyName = System.Convert.ToChar(((int)'A') + whiteKeyOffset).ToString() + octaveOffset.ToString();
+							keyName = System.Convert.ToChar('A' + whiteKeyOffset).ToString() + octaveOffset.ToString();
 							break;
 					}
 				} else if (keyXPos < whiteKeyWidth * 1.0/3.0 && (octaveOffset > 0 || whiteKeyOffset > 0)) { // Left third on black key
@@ -123,17 +123,17 @@ namespace EVRITRO.LegoRcx.MusicSampleCS
 						case 3: // D
 						case 4: // E
 						case 6: // G
-							keyName = System.Convert.ToChar(((int)'A') + whiteKeyOffset).ToString() + octaveOffset.ToString() + "Flat";
+							keyName = System.Convert.ToChar('A' + whiteKeyOffset).ToString() + octaveOffset.ToString() + "Flat";
 							break;
 						default: // No black key above this one (see switch, above)
-							keyName = System.Convert.ToChar(((int)'A') + whiteKeyOffset).ToString() + octaveOffset.ToString();
+							keyName = System.Convert.ToChar('A' + whiteKeyOffset).ToString() + octaveOffset.ToString();
 							break;
 					}
 				} else { // Middle third on black key
-					keyName = System.Convert.ToChar(((int)'A') + whiteKeyOffset).ToString() + octaveOffset.ToString();
+					keyName = System.Convert.ToChar('A' + whiteKeyOffset).ToString() + octaveOffset.ToString();
 				}
 			} else { // Not black key
-				keyName = System.Convert.ToChar(((int)'A') + whiteKeyOffset).ToString() + octaveOffset.ToString();
+				keyName = System.Convert.ToChar('A' + whiteKeyOffset).ToString() + octaveOffset.ToString();
 			}
 			RcxNote key = (RcxNote)Enum.Parse(typeof(RcxNote), keyName);
 

@@ -77,8 +77,8 @@ namespace EVRITRO.LegoRcx.MusicSampleJS
 						case 4:
 						case 5:
 							e.Graphics.FillRectangle(Brushes.Black, 
-								whiteKeyWidth*i+(float)(whiteKeyWidth*2/3), 
-								0, (float)(whiteKeyWidth*2/3), 
+								whiteKeyWidth*i+whiteKeyWidth*2/3, 
+								0, whiteKeyWidth*2/3, 
 								this.Height*3/4);
 							break;
 					}
