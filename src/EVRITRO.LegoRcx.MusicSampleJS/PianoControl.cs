@@ -181,12 +181,12 @@ namespace EVRITRO.LegoRcx.MusicSampleJS
 		private void PianoControl_MouseDown(object sender, System.Windows.Forms.MouseEventArgs e)
 		{
 			double key_width = (this.Width/52d);
-			// pos is the white-key index. oct_multi is the letter offset from A. Octave numbers
+			// pos is the white-key index and letter_offset counts letters from A. Octave numbers
 			// advance at C, which is why 5 is added. For example, pos 9 gives oct_pos 14/7=2 and
-			// oct_multi 2, so the note is "C2".
+			// letter_offset 2, so the note is "C2".
 			int pos = (int)(e.X/key_width);
 			int oct_pos = (pos+5)/7;
-			int oct_multi = pos%7;
+			int letter_offset = pos%7;
 			string note;
 			int inside_key;
 			// Black keys only cover the top three quarters. oct_pos 8 is reached only by the final
@@ -198,17 +198,17 @@ namespace EVRITRO.LegoRcx.MusicSampleJS
 				// sharp, except for B and E.
 				if (inside_key > (key_width*2/3))
 				{
-					switch (oct_multi)
+					switch (letter_offset)
 					{
 						case 0:
 						case 2:
 						case 3:
 						case 5:
 						case 6:
-							note=((char)('A'+oct_multi)).ToString()+oct_pos.ToString()+"Sharp";
+							note=((char)('A'+letter_offset)).ToString()+oct_pos.ToString()+"Sharp";
 							break;
 						default:
-							note=((char)('A'+oct_multi)).ToString()+oct_pos.ToString();
+							note=((char)('A'+letter_offset)).ToString()+oct_pos.ToString();
 							break;
 					}
 				}
@@ -216,29 +216,29 @@ namespace EVRITRO.LegoRcx.MusicSampleJS
 				{
 					// The left third is this letter's flat, except for C and F. A0 has no key to
 					// its left.
-					if (oct_pos > 0 || oct_multi > 0)
+					if (oct_pos > 0 || letter_offset > 0)
 					{
-						switch (oct_multi)
+						switch (letter_offset)
 						{
 							case 0:
 							case 1:
 							case 3:
 							case 4:
 							case 6:
-								note = ((char)('A'+oct_multi)).ToString()+oct_pos.ToString()+"Flat";
+								note = ((char)('A'+letter_offset)).ToString()+oct_pos.ToString()+"Flat";
 								break;
 							default:
-								note=((char)('A'+oct_multi)).ToString()+oct_pos.ToString();
+								note=((char)('A'+letter_offset)).ToString()+oct_pos.ToString();
 								break;
 						}
 					}
-					else note=((char)('A'+oct_multi)).ToString()+oct_pos.ToString();
+					else note=((char)('A'+letter_offset)).ToString()+oct_pos.ToString();
 				}
 				else
-					note=((char)('A'+oct_multi)).ToString()+oct_pos.ToString();
+					note=((char)('A'+letter_offset)).ToString()+oct_pos.ToString();
 			}
 			else
-				note=((char)('A'+oct_multi)).ToString()+oct_pos.ToString();
+				note=((char)('A'+letter_offset)).ToString()+oct_pos.ToString();
 
 			// Built names such as "D2Flat" or "C2Sharp" must exist in RcxNote, or Enum.Parse
 			// throws.
