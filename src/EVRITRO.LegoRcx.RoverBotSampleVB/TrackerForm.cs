@@ -46,8 +46,8 @@ public class TrackerForm : Form {
         if (_rcx != null) {
             _rcx.Dispose();
         }
-        if (disposing) if (components != null) components.Dispose();
         if (disposing) {
+            if (components != null) components.Dispose();
             _screenGraphics.Dispose();
             _trackedGraphics.Dispose();
             _trackedBitmap.Dispose();
